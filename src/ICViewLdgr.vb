@@ -714,6 +714,10 @@ Public Class ICViewLdgr
             MsgBox("No Data Exist to Export!")
             Exit Sub
         End If
+        ' Excel opens the report's HTML table saved as an .xls file.
+        Dim dlgSave As New SaveFileDialog
+        dlgSave.Filter = "Excel Files (*.xls)|*.xls"
+        If dlgSave.ShowDialog() = DialogResult.OK Then File.WriteAllText(dlgSave.FileName, ConvertToHtmlFile())
     End Sub
     Private Sub ExitToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem2.Click
         Me.Close()
