@@ -391,6 +391,7 @@ Public Class ICViewLdgr
                 ' undone here, and the grid keeps its earlier contents.
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Len(Trim(mErrMessage)) > 0 Then
+                    Me.Cursor = Cursors.Default
                     MsgBox(mErrMessage & " - " & mQuery)
                     Exit Sub
                 End If
@@ -408,6 +409,7 @@ Public Class ICViewLdgr
                 mQuery = mQuery & "tranno=" & Tranno & " "
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Len(Trim(mErrMessage)) > 0 Then
+                    Me.Cursor = Cursors.Default
                     MsgBox(mErrMessage & " - " & mQuery)
                     Exit Sub
                 End If
@@ -695,6 +697,7 @@ Public Class ICViewLdgr
         With objRpt3
             .WebBrowser1.DocumentText = vHTML
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdExt.Click
