@@ -47,7 +47,7 @@ Public Class ICViewLdgr
     ''' Sets up the title, access flags, saved dates, branch and location lists. When an item code
     ''' arrives through sLinkDoc, it shows the ledger straight away.
     ''' </summary>
-    Private Sub GLGenldgr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ICViewLdgr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim dtloca As DataTable
         Dim result As Object
@@ -252,7 +252,7 @@ Public Class ICViewLdgr
     ''' set. It uses mdatefm, mdateto, sbranlist and MLocaList exactly as they currently stand.
     ''' </summary>
     Private Sub ShowLedger()
-        Dim rcount As Integer
+        Dim vItemCode As Integer
         Dim CalcBalAmnt As Double
         Dim CalcBalQty As Double
         Dim CalcDrQty As Double
@@ -260,9 +260,9 @@ Public Class ICViewLdgr
         Dim CalcCrQty As Double
         Dim CalcCrAmnt As Double
         Dim Tbalrate As Double
-        Dim TransMarkup As Integer
-        Dim TransCostRate As Double
-        Dim TranCostRate As Double
+        Dim TransIcCalc As Integer
+        Dim DrCostRate As Double
+        Dim CrCostRate As Double
         Dim Tranno As Integer
 
         Me.Cursor = Cursors.AppStarting
@@ -357,35 +357,35 @@ Public Class ICViewLdgr
         dtTable = getdata(dsnCompType, dsnCompStr, mQuery)
         ttrdr.Text = 0
         ttrcr.Text = 0
-        rcount = Val(itemcdfm.Text)
+        vItemCode = Val(itemcdfm.Text)
         CalcBalQty = 0
         CalcBalAmnt = 0
         Tbalrate = 0
         For Each dstRow As Data.DataRow In dtTable.Rows
             Tranno = IIf(IsDBNull(dstRow.Item("Tranno")), 0, Val(dstRow.Item("Tranno")))
 
-            TransMarkup = IIf(IsDBNull(dstRow.Item("iccalc")), 0, Val(dstRow.Item("iccalc")))
+            TransIcCalc = IIf(IsDBNull(dstRow.Item("iccalc")), 0, Val(dstRow.Item("iccalc")))
             CalcDrQty = IIf(IsDBNull(dstRow.Item("DrQty")), 0, Val(dstRow.Item("DrQty")))
             CalcCrQty = IIf(IsDBNull(dstRow.Item("CrQty")), 0, Val(dstRow.Item("CrQty")))
             CalcDrAmnt = IIf(IsDBNull(dstRow.Item("DrAmnt")), 0, Val(dstRow.Item("DrAmnt")))
             CalcCrAmnt = IIf(IsDBNull(dstRow.Item("CrAmnt")), 0, Val(dstRow.Item("CrAmnt")))
 
-            TransCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
-            TranCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
+            DrCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
+            CrCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
             ' When the document type's iccalc is above zero and this receipt's rate differs from
             ' the running average, its amount is replaced by quantity times the running average
             ' and written back to ictran. Merely showing the ledger therefore changes stored
             ' costs. Example: with a balance of 100 at 1,250.00 (rate 12.5), a receipt of 10
             ' stored at 130.00 (rate 13) becomes 125.00 at 12.5.
-            If TransMarkup > 0 And Not CalcDrQty = 0 And Not TransCostRate = Tbalrate Then
+            If TransIcCalc > 0 And Not CalcDrQty = 0 And Not DrCostRate = Tbalrate Then
                 CalcDrAmnt = Math.Round(CalcDrQty * Tbalrate, 4)
-                TransCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
+                DrCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
 
                 ' costamnt is stored at 2 decimals while costrate keeps 4. The stored row is found
                 ' by item, voucher type, voucher number and tranno, not by branch or location.
                 mQuery = "update ictran" & sYearTag & " set costamnt=" & Math.Round(CalcDrAmnt, 2%) & ","
-                mQuery = mQuery & "costrate=" & TransCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
-                mQuery = mQuery & "itemcode=" & rcount & " and vochtype='" & Replace(dstRow.Item("vochtype").ToString(), "'", "''") & "' and vochno='" & Replace(dstRow.Item("vochno").ToString(), "'", "''") & "' and "
+                mQuery = mQuery & "costrate=" & DrCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
+                mQuery = mQuery & "itemcode=" & vItemCode & " and vochtype='" & Replace(dstRow.Item("vochtype").ToString(), "'", "''") & "' and vochno='" & Replace(dstRow.Item("vochno").ToString(), "'", "''") & "' and "
                 mQuery = mQuery & "tranno=" & Tranno & " "
                 ' Each update is a separate call. If one fails, the updates sent before it are not
                 ' undone here, and the grid keeps its earlier contents.
@@ -399,13 +399,13 @@ Public Class ICViewLdgr
             ' Issues are re-costed the same way. Example: with a balance of 90 at 1,125.00 (rate
             ' 12.5), an issue of 10 stored at 130.00 becomes 125.00, leaving 80 at 1,000.00 and
             ' the rate still 12.5.
-            If TransMarkup > 0 And Not CalcCrQty = 0 And Not TranCostRate = Tbalrate Then
+            If TransIcCalc > 0 And Not CalcCrQty = 0 And Not CrCostRate = Tbalrate Then
                 CalcCrAmnt = Math.Round(CalcCrQty * Tbalrate, 4)
-                TranCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
+                CrCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
 
                 mQuery = "update ictran" & sYearTag & " set costamnt=" & Math.Round(CalcCrAmnt, 2%) & ","
-                mQuery = mQuery & "costrate=" & TranCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
-                mQuery = mQuery & "itemcode=" & rcount & " and vochtype='" & Replace(dstRow.Item("vochtype").ToString(), "'", "''") & "' and vochno='" & Replace(dstRow.Item("vochno").ToString(), "'", "''") & "' and "
+                mQuery = mQuery & "costrate=" & CrCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
+                mQuery = mQuery & "itemcode=" & vItemCode & " and vochtype='" & Replace(dstRow.Item("vochtype").ToString(), "'", "''") & "' and vochno='" & Replace(dstRow.Item("vochno").ToString(), "'", "''") & "' and "
                 mQuery = mQuery & "tranno=" & Tranno & " "
                 mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
                 If Len(Trim(mErrMessage)) > 0 Then
@@ -424,8 +424,8 @@ Public Class ICViewLdgr
             ttrdr.Text = Val(ttrdr.Text) + CalcDrQty
             ttrcr.Text = Val(ttrcr.Text) + CalcCrQty
 
-            dstRow.Item("drrate") = TransCostRate
-            dstRow.Item("crrate") = TranCostRate
+            dstRow.Item("drrate") = DrCostRate
+            dstRow.Item("crrate") = CrCostRate
             dstRow.Item("balqty") = CalcBalQty
             dstRow.Item("balamnt") = CalcBalAmnt
             dstRow.Item("balrate") = Tbalrate
@@ -673,7 +673,7 @@ Public Class ICViewLdgr
     ''' </summary>
     Private Sub RefrPrnt(ByVal destout As Integer)
         Dim vHTML As String = ""
-        Dim objRpt3 As ShowHTMLRpt
+        Dim objRpt As ShowHTMLRpt
 
         misErrors = VariantType.Empty
 
@@ -693,8 +693,8 @@ Public Class ICViewLdgr
         vHTML = ""
         vHTML = ConvertToHtmlFile()
         Me.Cursor = Cursors.Default
-        objRpt3 = New ShowHTMLRpt
-        With objRpt3
+        objRpt = New ShowHTMLRpt
+        With objRpt
             .WebBrowser1.DocumentText = vHTML
             .ShowDialog()
             .Dispose()
@@ -706,13 +706,13 @@ Public Class ICViewLdgr
     ''' <summary>
     ''' Leaves the cursor in its normal state when the form goes away.
     ''' </summary>
-    Private Sub GenLedgr_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub ICViewLdgr_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub itemcdfm_desc_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
     End Sub
-    Private Sub CompanyProfileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+    Private Sub ExportToExcelToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         If DataGridView1.Rows.Count <= 0 Then
             MsgBox("No Data Exist to Export!")
             Exit Sub
@@ -770,9 +770,9 @@ Public Class ICViewLdgr
         Dim CalcCrQty As Double
         Dim CalcCrAmnt As Double
         Dim Tbalrate As Double
-        Dim TransMarkup As Integer
-        Dim TransCostRate As Double
-        Dim TranCostRate As Double
+        Dim TransIcCalc As Integer
+        Dim DrCostRate As Double
+        Dim CrCostRate As Double
         Dim Tranno As Integer
 
         If Val(Trim(itemcdfm.Text)) <= 0 Then Exit Sub
@@ -873,21 +873,21 @@ Public Class ICViewLdgr
             For Each dstRow As Data.DataRow In dtTable.Rows
                 Tranno = IIf(IsDBNull(dstRow.Item("Tranno")), 0, Val(dstRow.Item("Tranno")))
 
-                TransMarkup = IIf(IsDBNull(dstRow.Item("iccalc")), 0, Val(dstRow.Item("iccalc")))
+                TransIcCalc = IIf(IsDBNull(dstRow.Item("iccalc")), 0, Val(dstRow.Item("iccalc")))
                 CalcDrQty = IIf(IsDBNull(dstRow.Item("DrQty")), 0, Val(dstRow.Item("DrQty")))
                 CalcCrQty = IIf(IsDBNull(dstRow.Item("CrQty")), 0, Val(dstRow.Item("CrQty")))
                 CalcDrAmnt = IIf(IsDBNull(dstRow.Item("DrAmnt")), 0, Val(dstRow.Item("DrAmnt")))
                 CalcCrAmnt = IIf(IsDBNull(dstRow.Item("CrAmnt")), 0, Val(dstRow.Item("CrAmnt")))
 
-                TransCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
-                TranCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
+                DrCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
+                CrCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
                 ' Same re-costing rule as ShowLedger, applied to the full year for this item.
-                If TransMarkup > 0 And Not CalcDrQty = 0 And Not TransCostRate = Tbalrate Then
+                If TransIcCalc > 0 And Not CalcDrQty = 0 And Not DrCostRate = Tbalrate Then
                     CalcDrAmnt = Math.Round(CalcDrQty * Tbalrate, 4)
-                    TransCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
+                    DrCostRate = Math.Round(calcDiv(CalcDrAmnt, CalcDrQty), 4)
 
                     mQuery = "update ictran" & sYearTag & " set costamnt=" & Math.Round(CalcDrAmnt, 2%) & ","
-                    mQuery = mQuery & "costrate=" & TransCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
+                    mQuery = mQuery & "costrate=" & DrCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
                     mQuery = mQuery & "itemcode=" & mitemcode & " and vochtype='" & Replace(dstRow.Item("vochtype").ToString(), "'", "''") & "' and vochno='" & Replace(dstRow.Item("vochno").ToString(), "'", "''") & "' and "
                     mQuery = mQuery & "tranno=" & Tranno & " "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
@@ -896,12 +896,12 @@ Public Class ICViewLdgr
                         Exit Sub
                     End If
                 End If
-                If TransMarkup > 0 And Not CalcCrQty = 0 And Not TranCostRate = Tbalrate Then
+                If TransIcCalc > 0 And Not CalcCrQty = 0 And Not CrCostRate = Tbalrate Then
                     CalcCrAmnt = Math.Round(CalcCrQty * Tbalrate, 4)
-                    TranCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
+                    CrCostRate = Math.Round(calcDiv(CalcCrAmnt, CalcCrQty), 4)
 
                     mQuery = "update ictran" & sYearTag & " set costamnt=" & Math.Round(CalcCrAmnt, 2%) & ","
-                    mQuery = mQuery & "costrate=" & TranCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
+                    mQuery = mQuery & "costrate=" & CrCostRate & ",calccost=1,costdate='" & Format(Now, sDtQuery) & "' where "
                     mQuery = mQuery & "itemcode=" & mitemcode & " and vochtype='" & Replace(dstRow.Item("vochtype").ToString(), "'", "''") & "' and vochno='" & Replace(dstRow.Item("vochno").ToString(), "'", "''") & "' and "
                     mQuery = mQuery & "tranno=" & Tranno & " "
                     mErrMessage = exec_sql(dsnCompType, dsnCompStr, mQuery)
@@ -916,8 +916,8 @@ Public Class ICViewLdgr
                 ttrdr.Text = Val(ttrdr.Text) + CalcDrQty
                 ttrcr.Text = Val(ttrcr.Text) + CalcCrQty
 
-                dstRow.Item("drrate") = TransCostRate
-                dstRow.Item("crrate") = TranCostRate
+                dstRow.Item("drrate") = DrCostRate
+                dstRow.Item("crrate") = CrCostRate
                 dstRow.Item("balqty") = CalcBalQty
                 dstRow.Item("balamnt") = CalcBalAmnt
                 dstRow.Item("balrate") = Tbalrate
@@ -945,125 +945,125 @@ Public Class ICViewLdgr
     ''' </summary>
     Private Function ConvertToHtmlFile() As String
         Dim Strval As String = ""
-        Dim allTasksContent As New StringBuilder()
+        Dim HtmlContent As New StringBuilder()
         Dim i As Integer
         Dim ColList As String
         Dim ColHead As String
         Dim ColNo As Integer
 
-        allTasksContent.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
+        HtmlContent.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
 
         ' heading
-        allTasksContent.Append("<head>")
-        allTasksContent.Append("<title>")
-        allTasksContent.Append("</title>")
-        allTasksContent.Append("<style>")
-        allTasksContent.Append("p.ex1 {")
-        allTasksContent.Append("padding-bottom: 25px;")
-        allTasksContent.Append("}")
-        allTasksContent.Append("</style>")
-        allTasksContent.Append("</head>")
+        HtmlContent.Append("<head>")
+        HtmlContent.Append("<title>")
+        HtmlContent.Append("</title>")
+        HtmlContent.Append("<style>")
+        HtmlContent.Append("p.ex1 {")
+        HtmlContent.Append("padding-bottom: 25px;")
+        HtmlContent.Append("}")
+        HtmlContent.Append("</style>")
+        HtmlContent.Append("</head>")
 
-        allTasksContent.Append("<body>")
-        allTasksContent.Append("<br />")
-        allTasksContent.Append("<center><h1>" & scompnameprint & "</center></h1>")
-        allTasksContent.Append("<center><h3>Stock Ledger</center></h3>")
-        allTasksContent.Append("<center><h3>" & "For the Period : " & Format(datefm.Value, sDTDefaultFMT) & " - " & Format(dateto.Value, sDTDefaultFMT) & "</center></h3>")
-        allTasksContent.Append("<br />")
-        allTasksContent.Append("<center><h3>" & "Item : " & itemcdfm.Text & " - " & itemcdfm_desc.Text & "</center></h3>")
-        allTasksContent.Append("<br />")
+        HtmlContent.Append("<body>")
+        HtmlContent.Append("<br />")
+        HtmlContent.Append("<center><h1>" & scompnameprint & "</center></h1>")
+        HtmlContent.Append("<center><h3>Stock Ledger</center></h3>")
+        HtmlContent.Append("<center><h3>" & "For the Period : " & Format(datefm.Value, sDTDefaultFMT) & " - " & Format(dateto.Value, sDTDefaultFMT) & "</center></h3>")
+        HtmlContent.Append("<br />")
+        HtmlContent.Append("<center><h3>" & "Item : " & itemcdfm.Text & " - " & itemcdfm_desc.Text & "</center></h3>")
+        HtmlContent.Append("<br />")
 
         ColList = ""
         ColList = "ROWID,BRANCODE,VOCHTYPE,VOCHNO,VOCHDATE,LOCACODE,DRQTY,DRRATE,DRAMNT,CRQTY,CRRATE,CRAMNT,BALQTY,BALRATE,BALAMNT"
         ColHead = ""
         ColHead = "ROWID,TRANNO,DRQTY,DRRATE,DRAMNT,CRQTY,CRRATE,CRAMNT,BALQTY,BALRATE,BALAMNT"
 
-        allTasksContent.Append("<p class='ex1'>")
-        allTasksContent.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
-        allTasksContent.Append("style='border: solid 1px blue; font-size: x-small;'>")
+        HtmlContent.Append("<p class='ex1'>")
+        HtmlContent.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
+        HtmlContent.Append("style='border: solid 1px blue; font-size: x-small;'>")
 
-        allTasksContent.Append("<tr align='center' valign='top'>")
+        HtmlContent.Append("<tr align='center' valign='top'>")
         For ColNo = 0 To DataGridView1.Columns.Count - 1
             If DataGridView1.Columns(ColNo).Visible Then
-                allTasksContent.Append("<td align='center' valign='top' style='border: solid 1px blue;'>")
-                allTasksContent.Append(DataGridView1.Columns(ColNo).HeaderText)
-                allTasksContent.Append("</td>")
+                HtmlContent.Append("<td align='center' valign='top' style='border: solid 1px blue;'>")
+                HtmlContent.Append(DataGridView1.Columns(ColNo).HeaderText)
+                HtmlContent.Append("</td>")
             End If
         Next
-        allTasksContent.Append("</tr>")
+        HtmlContent.Append("</tr>")
 
         For i = 0 To DataGridView1.Rows.Count - 1
-            allTasksContent.Append("<tr align='left' valign='top'>")
+            HtmlContent.Append("<tr align='left' valign='top'>")
             For ColNo = 0 To DataGridView1.Columns.Count - 1
                 If DataGridView1.Columns(ColNo).Visible Then
                     If DataGridView1.Columns(ColNo).Name.ToUpper.Contains("DATE") Then
-                        allTasksContent.Append("<td align='center' valign='top' style='border: solid 1px blue;'>")
+                        HtmlContent.Append("<td align='center' valign='top' style='border: solid 1px blue;'>")
                         If IsDBNull(DataGridView1.Rows(i).Cells(ColNo).Value) Then
-                            allTasksContent.Append("&nbsp")
+                            HtmlContent.Append("&nbsp")
                         ElseIf Len(Trim(DataGridView1.Rows(i).Cells(ColNo).Value)) <= 0 Then
-                            allTasksContent.Append("&nbsp")
+                            HtmlContent.Append("&nbsp")
                         Else
-                            allTasksContent.Append(Format(DataGridView1.Rows(i).Cells(ColNo).Value, "dd-MM-yyyy"))
+                            HtmlContent.Append(Format(DataGridView1.Rows(i).Cells(ColNo).Value, "dd-MM-yyyy"))
                         End If
-                        allTasksContent.Append("</td>")
+                        HtmlContent.Append("</td>")
 
                     ElseIf DataGridView1.Columns(ColNo).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight Then
-                        allTasksContent.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")
+                        HtmlContent.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")
                         If IsDBNull(DataGridView1.Rows(i).Cells(ColNo).Value) Then
-                            allTasksContent.Append("&nbsp")
+                            HtmlContent.Append("&nbsp")
                         ElseIf Len(Trim(DataGridView1.Rows(i).Cells(ColNo).Value)) <= 0 Then
-                            allTasksContent.Append("&nbsp")
+                            HtmlContent.Append("&nbsp")
                         Else
-                            allTasksContent.Append(DataGridView1.Rows(i).Cells(ColNo).Value)
+                            HtmlContent.Append(DataGridView1.Rows(i).Cells(ColNo).Value)
                         End If
-                        allTasksContent.Append("</td>")
+                        HtmlContent.Append("</td>")
                     Else
-                        allTasksContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
+                        HtmlContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
                         If IsDBNull(DataGridView1.Rows(i).Cells(ColNo).Value) Then
-                            allTasksContent.Append("&nbsp")
+                            HtmlContent.Append("&nbsp")
                         ElseIf Len(Trim(DataGridView1.Rows(i).Cells(ColNo).Value)) <= 0 Then
-                            allTasksContent.Append("&nbsp")
+                            HtmlContent.Append("&nbsp")
                         Else
-                            allTasksContent.Append(DataGridView1.Rows(i).Cells(ColNo).Value)
+                            HtmlContent.Append(DataGridView1.Rows(i).Cells(ColNo).Value)
                         End If
-                        allTasksContent.Append("</td>")
+                        HtmlContent.Append("</td>")
                     End If
                 End If
             Next
 
-            allTasksContent.Append("</tr>")
+            HtmlContent.Append("</tr>")
         Next
 
 
         ' The totals row has fixed cells (label, four blanks, In, Out, closing quantity),
         ' independent of the visible columns.
-        allTasksContent.Append("<tr align='center' valign='top'>")
-        allTasksContent.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")
-        allTasksContent.Append("Total : ")
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
-        allTasksContent.Append(ttrdr.Text)
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("<td align='center' valign='top' style='border: solid 1px black;'>")
-        allTasksContent.Append(ttrcr.Text)
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("<td align='right' valign='top' style='border: solid 1px black;'>")
-        allTasksContent.Append(tclose.Text)
-        allTasksContent.Append("</td>")
-        allTasksContent.Append("</tr>")
+        HtmlContent.Append("<tr align='center' valign='top'>")
+        HtmlContent.Append("<td align='right' valign='top' style='border: solid 1px blue;'>")
+        HtmlContent.Append("Total : ")
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("<td align='left' valign='top' style='border: solid 1px blue;'>")
+        HtmlContent.Append(ttrdr.Text)
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("<td align='center' valign='top' style='border: solid 1px black;'>")
+        HtmlContent.Append(ttrcr.Text)
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("<td align='right' valign='top' style='border: solid 1px black;'>")
+        HtmlContent.Append(tclose.Text)
+        HtmlContent.Append("</td>")
+        HtmlContent.Append("</tr>")
 
-        allTasksContent.Append("</table>")
-        allTasksContent.Append("</p>")
-        allTasksContent.Append("</body></html>")
-        ConvertToHtmlFile = allTasksContent.ToString()
+        HtmlContent.Append("</table>")
+        HtmlContent.Append("</p>")
+        HtmlContent.Append("</body></html>")
+        ConvertToHtmlFile = HtmlContent.ToString()
     End Function
 
     Private Sub cmdprnt2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

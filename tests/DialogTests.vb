@@ -73,11 +73,11 @@ Public Class DialogTests
     <Test>
     Public Sub ExportToExcel_SavesTheReportTable_OrSaysThereIsNoData()
         Open()
-        Assert.That(Answering(Sub() Form.CompanyProfileToolStripMenuItem.PerformClick()), Iz.EqualTo({"No Data Exist to Export!"}))
+        Assert.That(Answering(Sub() Form.ExportToExcelToolStripMenuItem.PerformClick()), Iz.EqualTo({"No Data Exist to Export!"}))
 
         ShowItem("101")
         Dim sFile = IO.Path.Combine(sStartupPath, "ledger.xls")
-        Answering(Sub() Form.CompanyProfileToolStripMenuItem.PerformClick(),
+        Answering(Sub() Form.ExportToExcelToolStripMenuItem.PerformClick(),
             Sub(f)
                 For Each oControl In Descendants(f)
                     If TypeOf oControl Is ComboBox AndAlso CType(oControl, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then oControl.Text = sFile
