@@ -26,7 +26,7 @@ Public Class ICViewLdgr
             Case Keys.Enter
                 ' ActiveControl is a container when focus sits inside a nested control, so only
                 ' controls placed directly on the form match here.
-                Dim CtrlType As String = Me.ActiveControl.GetType().Name.Trim().ToString().ToUpper()
+                Dim CtrlType As String = Me.ActiveControl.GetType().Name.Trim().ToUpper()
                 Select Case CtrlType
                     Case "TextBox".ToUpper
                         SendKeys.Send("{tab}")
@@ -353,7 +353,6 @@ Public Class ICViewLdgr
         ' changes the running average and which rows get re-costed.
         mQuery = mQuery & "order by dt.itemcode,dt.vochdate,x.seqno,dt.brancode,dt.vochtype,dt.vochno,dt.tranno "
 
-        dtTable = New DataTable("RptTable")
         dtTable = getdata(dsnCompType, dsnCompStr, mQuery)
         ttrdr.Text = 0
         ttrcr.Text = 0
@@ -690,7 +689,6 @@ Public Class ICViewLdgr
             Exit Sub
         End If
         Me.Cursor = Cursors.Default
-        vHTML = ""
         vHTML = ConvertToHtmlFile()
         Me.Cursor = Cursors.Default
         objRpt = New ShowHTMLRpt
@@ -762,7 +760,7 @@ Public Class ICViewLdgr
     Private Sub cmdRecalc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRecalc.Click
         Dim dtgetItem As DataTable
         Dim i As Integer
-        Dim msg As VariantType
+        Dim msg As MsgBoxResult
         Dim CalcBalAmnt As Double
         Dim CalcBalQty As Double
         Dim CalcDrQty As Double
@@ -789,10 +787,8 @@ Public Class ICViewLdgr
         Me.Cursor = Cursors.AppStarting
         ' After this, mdatefm and mdateto stay at the year start and today. The ShowLedger call at
         ' the end uses them, while the date pickers and the printed period keep their own values.
-        mdatefm = Format(sYearFrom, sDTDefaultFMT).ToString
-        mdateto = Format(Now, sDTDefaultFMT).ToString
-        mdatefm = Format(sYearFrom, sDTDefaultFMT).ToString
-        mdateto = Format(Now, sDTDefaultFMT).ToString
+        mdatefm = Format(sYearFrom, sDTDefaultFMT)
+        mdateto = Format(Now, sDTDefaultFMT)
 
         dtgetItem = GetItems(itemcdfm.Text)
         For i = 0 To dtgetItem.Rows.Count - 1
@@ -863,7 +859,6 @@ Public Class ICViewLdgr
             mQuery = mQuery & "left join addoctype x on x.vochtype=dt.vochtype "
             mQuery = mQuery & "order by dt.itemcode,dt.vochdate,x.seqno,dt.brancode,dt.vochtype,dt.vochno,dt.tranno "
 
-            dtTable = New DataTable("RptTable")
             dtTable = getdata(dsnCompType, dsnCompStr, mQuery)
             ttrdr.Text = 0
             ttrcr.Text = 0
@@ -944,11 +939,8 @@ Public Class ICViewLdgr
     ''' as dd-MM-yyyy. Right-aligned grid columns print right-aligned.
     ''' </summary>
     Private Function ConvertToHtmlFile() As String
-        Dim Strval As String = ""
         Dim HtmlContent As New StringBuilder()
         Dim i As Integer
-        Dim ColList As String
-        Dim ColHead As String
         Dim ColNo As Integer
 
         HtmlContent.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
@@ -972,11 +964,6 @@ Public Class ICViewLdgr
         HtmlContent.Append("<br />")
         HtmlContent.Append("<center><h3>" & "Item : " & itemcdfm.Text & " - " & itemcdfm_desc.Text & "</center></h3>")
         HtmlContent.Append("<br />")
-
-        ColList = ""
-        ColList = "ROWID,BRANCODE,VOCHTYPE,VOCHNO,VOCHDATE,LOCACODE,DRQTY,DRRATE,DRAMNT,CRQTY,CRRATE,CRAMNT,BALQTY,BALRATE,BALAMNT"
-        ColHead = ""
-        ColHead = "ROWID,TRANNO,DRQTY,DRRATE,DRAMNT,CRQTY,CRRATE,CRAMNT,BALQTY,BALRATE,BALAMNT"
 
         HtmlContent.Append("<p class='ex1'>")
         HtmlContent.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
